@@ -1,0 +1,5 @@
+option strict on
+option explicit on
+
+Partial Public Class inc_copyright
+End Class

@@ -1,0 +1,6 @@
+option strict on
+option explicit on
+
+Partial Public Class inc_topbar
+
+End Class
