@@ -83,7 +83,7 @@ Public Class discussionforum
     End Sub
 
     Private Sub bntnew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bntnew.Click
-        Response.Redirect("mediaadd.aspx")
+        Response.Redirect("media.aspx")
 
     End Sub
 
