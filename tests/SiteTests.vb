@@ -64,6 +64,11 @@ Public Class SiteTests
                         "TxtThreadTitle", "Posted thread", "TxtThreadDesc", "First line" & vbCrLf & "second line")
     End Function
 
+    Private Shared Sub AssertRedirect(response As HttpResponseMessage, ending As String)
+        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
+        Assert.EndsWith(ending, response.Headers.Location.ToString())
+    End Sub
+
     <Fact>
     Public Sub ListShowsTheTenNewestActiveThreadsWithTheirReplies()
         For n = 1 To 10
@@ -92,16 +97,12 @@ Public Class SiteTests
 
     <Fact>
     Public Sub NewButtonOpensTheForm()
-        Dim response = PostBack("discussionforum.aspx", "bntnew")
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.EndsWith("/media.aspx", response.Headers.Location.ToString())
+        AssertRedirect(PostBack("discussionforum.aspx", "bntnew"), "/media.aspx")
     End Sub
 
     <Fact>
     Public Sub PostingStoresTheThreadAndListsIt()
-        Dim response = PostThread("BtnPostMsg")
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.EndsWith("/discussionforum.aspx?msg=add", response.Headers.Location.ToString())
+        AssertRedirect(PostThread("BtnPostMsg"), "/discussionforum.aspx?msg=add")
 
         Assert.Equal(New Object() {"ann@example.com", "Ann", "Oslo", 1L, DateTime.Today.ToLongDateString(), "First line" & vbCrLf & "second line"},
                      Sql("SELECT Posted_By, UserName, Location, Status, Posted_Date, Thread_Description FROM Tbl_Discussion_Master WHERE Thread_Title = @p0", "Posted thread"))
@@ -123,9 +124,7 @@ Public Class SiteTests
 
     <Fact>
     Public Sub CancelReturnsToTheListAndStoresNothing()
-        Dim response = PostThread("Button1")
-        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.EndsWith("/discussionforum.aspx", response.Headers.Location.ToString())
+        AssertRedirect(PostThread("Button1"), "/discussionforum.aspx")
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Tbl_Discussion_Master")(0))
     End Sub
 
