@@ -54,8 +54,11 @@ Public Class discussionforum
                                       "AS Replies FROM Tbl_Discussion_Master m LEFT OUTER JOIN Tbl_Discussion_Detail c ON m.Thread_Id = c.Thread_Id Where m.status=1" & _
                                       " GROUP BY m.thread_Id,m.Posted_Date, m.Thread_Title Order by m.Posted_Date Desc", Dbcon)
         Dbcon.Open()
-        Forumdap.Fill(threadds, "Forum")
-        Dbcon.Close()
+        Try
+            Forumdap.Fill(threadds, "Forum")
+        Finally
+            Dbcon.Close()
+        End Try
 
         If threadds.Tables("Forum").Rows.Count <> 0 Then
 

@@ -54,9 +54,8 @@ Public Class media
             strcon = "new form"
             dbcon = New SqlConnection(ConfigurationSettings.AppSettings("ConStringSql"))
 
-            ' Only today's date goes in, as text in the server's current culture's long date
-            ' format.
-            strDate = DateTime.Today.ToLongDateString
+            ' Only today's date goes in, as yyyy-MM-dd text, so the list's text sort is newest first.
+            strDate = DateTime.Today.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
             'this statement gives the syntax i.e the field to be inserted and the result found in a form
             strsql = String.Format("insert into Tbl_Discussion_Master (Posted_Date, Posted_By, Thread_Title, " & _
                                    "Thread_Description, Status,UserName,Location )values(@PostedDate,  " & _
@@ -88,6 +87,8 @@ Public Class media
             ' Any failure keeps the visitor on the form and shows the exception text.
             LblMsg.Visible = True
             LblMsg.Text = ex.Message
+        Finally
+            dbcon.Close()
         End Try
     End Sub
 End Class

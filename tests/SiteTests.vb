@@ -104,7 +104,7 @@ Public Class SiteTests
     Public Sub PostingStoresTheThreadAndListsIt()
         AssertRedirect(PostThread("BtnPostMsg"), "/discussionforum.aspx?msg=add")
 
-        Assert.Equal(New Object() {"ann@example.com", "Ann", "Oslo", 1L, DateTime.Today.ToLongDateString(), "First line" & vbCrLf & "second line"},
+        Assert.Equal(New Object() {"ann@example.com", "Ann", "Oslo", 1L, DateTime.Today.ToString("yyyy-MM-dd"), "First line" & vbCrLf & "second line"},
                      Sql("SELECT Posted_By, UserName, Location, Status, Posted_Date, Thread_Description FROM Tbl_Discussion_Master WHERE Thread_Title = @p0", "Posted thread"))
         Dim html = GetPage("discussionforum.aspx?msg=add")
         Assert.Contains("<td>Posted thread</td><td>0</td>", html)
