@@ -95,7 +95,7 @@ Public Class discussionforum
     ''' last item bound.
     ''' </summary>
     Private Sub DGforum_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles DGforum.ItemDataBound
-        Session("subj") = CType(e.Item.Cells(1), System.Web.UI.WebControls.TableCell).Text.ToString
+        Session("subj") = e.Item.Cells(1).Text
 
 
     End Sub
