@@ -45,7 +45,7 @@ Public Class discussionforum
     End Sub
 
     Sub loadthreads()
-        Dim Forumdap As New SqlDataAdapter()
+        Dim Forumdap As SqlDataAdapter
         Dim threadds As New DataSet
 
         ' Only status=1 threads, newest first. The LEFT JOIN keeps threads without replies, and

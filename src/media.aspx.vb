@@ -47,11 +47,9 @@ Public Class media
     Private Sub BtnPostMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnPostMsg.Click
         'This Event Gets the User Entered Fields and Inserted Into the  DataBase
         Dim strDate As String
-        Dim strcon As String
         Dim strsql As String
         Dim InsertCmd As SqlCommand
         Try
-            strcon = "new form"
             dbcon = New SqlConnection(ConfigurationSettings.AppSettings("ConStringSql"))
 
             ' Only today's date goes in, as yyyy-MM-dd text, so the list's text sort is newest first.
