@@ -10,7 +10,7 @@
 <asp:DataGrid ID="DGforum" runat="server" AutoGenerateColumns="True" CellPadding="4" />
 <asp:DataGrid ID="dgThreads" runat="server" />
 <p><asp:Label ID="lblmsg1" runat="server" Visible="False" /></p>
-<asp:Button ID="bntnew" runat="server" Text="New Discussion" />
+<asp:Button ID="btnNew" runat="server" Text="New Discussion" />
 <uc:copyright runat="server" />
 </form>
 </body>

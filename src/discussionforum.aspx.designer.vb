@@ -31,13 +31,13 @@ Partial Public Class discussionforum
     Protected WithEvents LblMsg As Global.System.Web.UI.WebControls.Label
 
     '''<summary>
-    '''bntnew control.
+    '''btnNew control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents bntnew As Global.System.Web.UI.WebControls.Button
+    Protected WithEvents btnNew As Global.System.Web.UI.WebControls.Button
 
     '''<summary>
     '''uh control.

@@ -85,7 +85,7 @@ Public Class discussionforum
 
     End Sub
 
-    Private Sub bntnew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bntnew.Click
+    Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Response.Redirect("media.aspx")
 
     End Sub

@@ -97,7 +97,7 @@ Public Class SiteTests
 
     <Fact>
     Public Sub NewButtonOpensTheForm()
-        AssertRedirect(PostBack("discussionforum.aspx", "bntnew"), "/media.aspx")
+        AssertRedirect(PostBack("discussionforum.aspx", "btnNew"), "/media.aspx")
     End Sub
 
     <Fact>
