@@ -4,7 +4,7 @@
 <html>
 <head><title>Discussion Forum</title></head>
 <body>
-<form id="uh" runat="server">
+<form id="form1" runat="server">
 <uc:topbar runat="server" />
 <p><asp:Label ID="LblMsg" runat="server" /></p>
 <asp:DataGrid ID="DGforum" runat="server" AutoGenerateColumns="True" CellPadding="4" />

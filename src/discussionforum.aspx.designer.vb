@@ -40,13 +40,13 @@ Partial Public Class discussionforum
     Protected WithEvents btnNew As Global.System.Web.UI.WebControls.Button
 
     '''<summary>
-    '''uh control.
+    '''form1 control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents uh As Global.System.Web.UI.HtmlControls.HtmlForm
+    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     '''<summary>
     '''lblmsg1 control.
